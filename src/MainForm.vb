@@ -13,6 +13,18 @@ Public Class MainForm
     Dim Draggable As Boolean
     Dim titlebar, closebtn, cbbtn, ubbtn As Rectangle
 
+    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        titlebar = New Rectangle(0, 0, 300, 20)
+        closebtn = New Rectangle(280, 0, 20, 20)
+        cbbtn = New Rectangle(10, 30, 135, 110)
+        ubbtn = New Rectangle(155, 30, 135, 110)
+    End Sub
+
+    Private Sub MainForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
+        MouseOffset = New Point(-e.X, -e.Y)
+        Draggable = True
+    End Sub
+
     Private Sub MainForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseUp
         Draggable = False
     End Sub

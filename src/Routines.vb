@@ -5,7 +5,7 @@ Module Routines
     ''' &amp;HFFFF.
     ''' </summary>
     Function RGB16(ByVal R As Byte, ByVal G As Byte, ByVal B As Byte) As UInt16
-        Return ((R * 31 + &H7F) / &HFF) << 11 Or ((G * &H3F + &H7F) / &HFF) << 5 Or ((B * 31 + &H7F) / &HFF)
+        Return ((R * 31 + &H7F) \ &HFF) << 11 Or ((G * &H3F + &H7F) \ &HFF) << 5 Or ((B * 31 + &H7F) \ &HFF)
     End Function
 
     Function RGB16(ByVal C As Color) As UInt16

@@ -29,11 +29,11 @@ Public Class SettingsDialog
     End Property
 
     ''' <summary>
-    ''' Non-numeric text keeps the last numeric value; the designer's initial 240 and 320 also
-    ''' arrive through this handler.
+    ''' Non-numeric text, or a number beyond the Integer range, keeps the last numeric value; the
+    ''' designer's initial 240 and 320 also arrive through this handler.
     ''' </summary>
     Private Sub Box_Changed(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged, TextBox2.TextChanged
-        If IsNumeric(TextBox1.Text) Then _Width = TextBox1.Text
-        If IsNumeric(TextBox2.Text) Then _Height = TextBox2.Text
+        If IsNumeric(TextBox1.Text) AndAlso Math.Abs(CDbl(TextBox1.Text)) < Integer.MaxValue Then _Width = TextBox1.Text
+        If IsNumeric(TextBox2.Text) AndAlso Math.Abs(CDbl(TextBox2.Text)) < Integer.MaxValue Then _Height = TextBox2.Text
     End Sub
 End Class

@@ -26,6 +26,7 @@ Public Class FormTests
             Assert.Equal(320, Dialog.BsHeight)
             Dialog.TextBox1.Text = "128"
             Dialog.TextBox1.Text = "12x"
+            Dialog.TextBox1.Text = "1e10"
             Dialog.TextBox2.Text = "160"
             Assert.Equal(128, Dialog.BsWidth)
             Assert.Equal(160, Dialog.BsHeight)

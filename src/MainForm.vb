@@ -75,6 +75,7 @@ Public Class MainForm
                         MsgBox("Can't write to file", MsgBoxStyle.Critical, "KO")
                     End Try
                 End If
+                Imagesource.Dispose()
             Catch ex As Exception
                 MsgBox("This isn't an image-file valid", MsgBoxStyle.Critical, "KO")
             End Try
@@ -102,28 +103,29 @@ Public Class MainForm
                         Try
                             ' Conversion runs inside this Try, so a RAW file shorter than width ×
                             ' height × 2 bytes is reported here as a write failure.
-                            Dim ImgDest As Bitmap = ConvertFromRaw(RAW, settingswin.BsWidth, settingswin.BsHeight)
-                            Dim ImgGraph As Graphics = Graphics.FromImage(ImgDest)
-                            ImgGraph.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                            Dim ImgEncoders As New System.Drawing.Imaging.EncoderParameters(1)
-                            ImgEncoders.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 100L)
-                            ' Lower-cased so ".PNG" matches; extensions not listed, such as
-                            ' ".jpeg", are saved as BMP.
-                            Dim ImgExt As String = Path.GetExtension(SaveFileDialog1.FileName).ToLower
-                            Dim ImgFmt As System.Drawing.Imaging.ImageFormat
-                            Select Case ImgExt
-                                Case ".gif"
-                                    ImgFmt = Imaging.ImageFormat.Gif
-                                Case ".jpg"
-                                    ImgFmt = Imaging.ImageFormat.Jpeg
-                                Case ".bmp"
-                                    ImgFmt = Imaging.ImageFormat.Bmp
-                                Case ".png"
-                                    ImgFmt = Imaging.ImageFormat.Png
-                                Case Else
-                                    ImgFmt = Imaging.ImageFormat.Bmp
-                            End Select
-                            ImgDest.Save(SaveFileDialog1.FileName, ImgFmt)
+                            Using ImgDest As Bitmap = ConvertFromRaw(RAW, settingswin.BsWidth, settingswin.BsHeight),
+                                    ImgGraph As Graphics = Graphics.FromImage(ImgDest)
+                                ImgGraph.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                                Dim ImgEncoders As New System.Drawing.Imaging.EncoderParameters(1)
+                                ImgEncoders.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 100L)
+                                ' Lower-cased so ".PNG" matches; extensions not listed, such as
+                                ' ".jpeg", are saved as BMP.
+                                Dim ImgExt As String = Path.GetExtension(SaveFileDialog1.FileName).ToLower
+                                Dim ImgFmt As System.Drawing.Imaging.ImageFormat
+                                Select Case ImgExt
+                                    Case ".gif"
+                                        ImgFmt = Imaging.ImageFormat.Gif
+                                    Case ".jpg"
+                                        ImgFmt = Imaging.ImageFormat.Jpeg
+                                    Case ".bmp"
+                                        ImgFmt = Imaging.ImageFormat.Bmp
+                                    Case ".png"
+                                        ImgFmt = Imaging.ImageFormat.Png
+                                    Case Else
+                                        ImgFmt = Imaging.ImageFormat.Bmp
+                                End Select
+                                ImgDest.Save(SaveFileDialog1.FileName, ImgFmt)
+                            End Using
                         Catch ex As Exception
                             MsgBox("Can't write to file", MsgBoxStyle.Critical, "KO")
                         End Try
@@ -133,6 +135,7 @@ Public Class MainForm
                 End Try
 
             End If
+            settingswin.Dispose()
         End If
     End Sub
 

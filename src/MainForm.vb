@@ -35,7 +35,7 @@ Public Class MainForm
             MousePos.Offset(MouseOffset.X, MouseOffset.Y)
             ' Tests the press point, not the current cursor, so a drag continues even when the
             ' cursor leaves the title bar.
-            If titlebar.Contains(0 - MouseOffset.X, 0 - MouseOffset.Y) Then
+            If titlebar.Contains(-MouseOffset.X, -MouseOffset.Y) Then
                 Location = MousePos
             End If
         End If
@@ -43,11 +43,11 @@ Public Class MainForm
 
     Private Sub MainForm_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Click
         ' Checks run in this order, so where rectangles overlap the close area wins.
-        If closebtn.Contains(0 - MouseOffset.X, 0 - MouseOffset.Y) Then
+        If closebtn.Contains(-MouseOffset.X, -MouseOffset.Y) Then
             Close()
-        ElseIf cbbtn.Contains(0 - MouseOffset.X, 0 - MouseOffset.Y) Then
+        ElseIf cbbtn.Contains(-MouseOffset.X, -MouseOffset.Y) Then
             CbBtn_Handler()
-        ElseIf ubbtn.Contains(0 - MouseOffset.X, 0 - MouseOffset.Y) Then
+        ElseIf ubbtn.Contains(-MouseOffset.X, -MouseOffset.Y) Then
             UbBtn_Handler()
         End If
     End Sub

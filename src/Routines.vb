@@ -16,11 +16,11 @@ Module Routines
     ''' Copies each channel's top bits into its empty low bits, so 31 expands to 255 and 0 stays 0.
     ''' </summary>
     Function RGB888(ByVal x As UInt16) As Color
-        Dim byte0, byte1, byte2 As Byte
-        byte0 = CByte(((x >> 8) And &HF8) Or ((x >> 13)))
-        byte1 = CByte(((x >> 3) And &HFC) Or ((x >> 9) And &H3))
-        byte2 = CByte((x << 3 And &HF8) Or ((x >> 2) And 7))
-        Return Color.FromArgb(byte0, byte1, byte2)
+        Dim R, G, B As Byte
+        R = CByte(((x >> 8) And &HF8) Or (x >> 13))
+        G = CByte(((x >> 3) And &HFC) Or ((x >> 9) And &H3))
+        B = CByte((x << 3 And &HF8) Or ((x >> 2) And 7))
+        Return Color.FromArgb(R, G, B)
     End Function
 
     Function ConvertToRaw(ByVal Source As Bitmap) As Byte()
